@@ -143,7 +143,7 @@ namespace Syncfusion.DocIO.DLS
             XElement sectPr = owner.Element(Entity.W + "sectPr");
             if (sectPr == null) owner.Add(entity.Element);
             else sectPr.AddBeforeSelf(entity.Element);
-            return Items.Count() - 1;
+            return Items.ToList().IndexOf(entity.Element);
         }
 
         public void Remove(T entity)
