@@ -20,7 +20,18 @@ eval "$(python3 -c "import xml.etree.ElementTree as E; a = E.parse('/tmp/AppTest
 
 # The report, served by its ASP.NET host as the README starts it.
 app=$PWD/src/ConsoleApplication1
-fastcgi-mono-server4 /applications=/:"$app" /socket=tcp:127.0.0.1:9000 & fastcgi=$!
+# Also served at /plain: the same report on a template whose bookmark B1 is outside the table.
+plain=$(mktemp -d); cp -r "$app/Web.config" "$app/bin" "$plain"; mkdir "$plain/App_Data"
+python3 - "$app/App_Data/Template.docx" "$plain/App_Data/Template.docx" <<'MOVE'
+import sys, zipfile
+source, target = zipfile.ZipFile(sys.argv[1]), zipfile.ZipFile(sys.argv[2], 'w')
+start = '<w:bookmarkStart w:id="0" w:name="B1"/>'
+for name in source.namelist():
+    part = source.read(name).decode()
+    target.writestr(name, part.replace(start, '').replace('<w:body><w:p>', '<w:body><w:p>' + start) if name == 'word/document.xml' else part)
+target.close()
+MOVE
+fastcgi-mono-server4 /applications=/:"$app",/plain:"$plain" /socket=tcp:127.0.0.1:9000 & fastcgi=$!
 nginx -c "$app/nginx.conf" & web=$!
 download=$(mktemp -d)
 for try in $(seq 30); do (cd "$download" && curl -sfOJ -D headers http://127.0.0.1:8080/report) && break; sleep 1; done
@@ -35,6 +46,11 @@ assert body.count('<w:tbl>') == 1 and len(tables) == 1 and rows == [(True, False
 CHECK
 then passed=$((passed + 1)); echo "PASS report: Generate Word.docx"
 else failed=$((failed + 1)); echo "FAIL report: Generate Word.docx"
+fi
+# There the report is the template unchanged: one table, its header row and the B1 row.
+if curl -sf -o "$plain/report.docx" http://127.0.0.1:8080/plain/report && python3 -c "import re, sys, zipfile; body = zipfile.ZipFile(sys.argv[1]).read('word/document.xml').decode(); assert body.count('<w:tbl>') == 1 and len(re.findall('<w:tr>', body)) == 2" "$plain/report.docx"
+then passed=$((passed + 1)); echo "PASS report: template unchanged when B1 is outside a table"
+else failed=$((failed + 1)); echo "FAIL report: template unchanged when B1 is outside a table"
 fi
 kill $fastcgi $web
 

@@ -15,7 +15,7 @@ namespace ConsoleApplication1
 
             Bookmark bookmark = document.Bookmarks.FindByName("B1");
             // The bookmark start's owning paragraph locates the row to repeat; if it is not in a
-            // table cell, tableRow and table stay null.
+            // table cell, tableRow and table stay null and the document is sent unchanged.
             WParagraph paragraph = ((ParagraphItem)bookmark.BookmarkStart).OwnerParagraph;
 
             WTableRow tableRow = null;
@@ -30,7 +30,7 @@ namespace ConsoleApplication1
                 index = document.LastSection.Tables.Add(table.Clone() as WTable);
             }
 
-            for (int i = 0; i < 5; i++)
+            for (int i = 0; tableRow != null && i < 5; i++)
             {
                 // Each pass appends a fresh clone, since one row instance cannot sit in a table
                 // twice.
@@ -38,7 +38,8 @@ namespace ConsoleApplication1
             }
 
             // The original is removed only after cloning, because the copies are taken from it.
-            document.LastSection.Body.ChildEntities.Remove(table);
+            if (table != null)
+                document.LastSection.Body.ChildEntities.Remove(table);
             try
             {
                 document.Save("Generate Word.docx", FormatType.Docx, HttpContext.Current.Response, HttpContentDisposition.Attachment);

@@ -56,6 +56,8 @@ Public Class Form1
             Dim preview As New PrintPreviewDialog
             preview.Document = pd
             preview.ShowDialog()
+            preview.Dispose()
+            pd.Dispose()
 
 
         Catch ex As Exception
