@@ -16,7 +16,7 @@ namespace ConsoleApplication1
             Bookmark bookmark = document.Bookmarks.FindByName("B1");
             // The bookmark start's owning paragraph locates the row to repeat; if it is not in a
             // table cell, tableRow and table stay null and the document is sent unchanged.
-            WParagraph paragraph = ((ParagraphItem)bookmark.BookmarkStart).OwnerParagraph;
+            WParagraph paragraph = bookmark.BookmarkStart.OwnerParagraph;
 
             WTableRow tableRow = null;
             int index = 0;
