@@ -22,10 +22,8 @@ Public Class Form1
         Grid.Data(1, 2) = style2.Store
 
         Grid.Model.Refresh()
-        Dim range As GridRangeInfo
         ' The range starts at row 1 and column 1, so headers are left out of the width fit.
-        range = Syncfusion.Windows.Forms.Grid.GridRangeInfo.Cells(1, 1, Grid.RowCount, Grid.ColCount)
-        Grid.Model.ColWidths.ResizeToFit(range, GridResizeToFitOptions.None)
+        Grid.Model.ColWidths.ResizeToFit(GridRangeInfo.Cells(1, 1, Grid.RowCount, Grid.ColCount), GridResizeToFitOptions.None)
         Grid.Model.EndUpdate(True)
         Grid.Model.Options.ActivateCurrentCellBehavior = CType(4, GridCellActivateAction)
 
@@ -45,12 +43,9 @@ Public Class Form1
 
     End Sub
 #End Region
-    Private colWidth As Integer
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Try
-            colWidth = Grid.ColWidths(1)
-
             Dim pd As New GridPrintDocument(Grid, True)
 
             Dim preview As New PrintPreviewDialog
